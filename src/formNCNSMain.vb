@@ -74,7 +74,7 @@ Public Class formNCNSMain
     ''' <remarks></remarks>
     Public Declare Unicode Function WritePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileSectionW" ( _
         ByVal lpAppName As String, _
-        ByVal lpString As String, _
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lpString As String, _
         ByVal lpFileName As String _
     ) As Integer
 

@@ -1,0 +1,49 @@
+Imports System.IO
+Imports _NCNS
+
+Public Class SettingsTests
+    Inherits FormTestBase
+
+    <Fact>
+    Public Sub ExitSavesSettingsAndNextStartReadsThemBack()
+        Dim f = ShowMain()
+        f.chkboxNTP_On.Checked = False
+        f.iSetup.pNTPServerList.Items.Add("127.0.0.1")
+        f.iSetup.pNTPServerList.Text = "127.0.0.1"
+        ClickMenu(f, "設定(&S)", "ログを表示(&L)")
+        f.Location = New Point(40, 30)
+        Dim port = f.iSetup.pSerialport.Text
+        ClickMenu(f, "ファイル(&F)", "終了(&X)")
+
+        Assert.Equal({"[INIT]", "Port=" & port, "NTP Sync=False", "NTP Server=127.0.0.1", "LOG=False", "X=40", "Y=30"},
+                     File.ReadAllLines(StartupFile("NCNS.ini")))
+        Assert.Equal({"ntp.nict.jp", "127.0.0.1"}, File.ReadAllLines(StartupFile("NTPServerList.txt")))
+
+        ' Mono centres a CenterScreen form again after Load, so the position is read where Load set it.
+        Dim g As New formNCNSMain
+        Dim loaded As Point
+        AddHandler g.Load, Sub() loaded = g.Location
+        g.Show()
+        Application.DoEvents()
+        Assert.Equal(New Point(40, 30), loaded)
+        Assert.False(g.chkboxNTP_On.Checked)
+        Assert.Equal({"ntp.nict.jp", "127.0.0.1"}, g.iSetup.pNTPServerList.Items.Cast(Of String)())
+        Assert.Equal("127.0.0.1", g.stsbarLabelServer.Text)
+        Assert.Equal(port, g.stsbarLabelPort.Text)
+        Assert.False(g.rtxtLog.Visible)
+        Assert.Equal(235, g.Height)
+    End Sub
+
+    <Fact>
+    Public Sub SavingKeepsOtherSectionsAndReplacesInit()
+        File.WriteAllText(StartupFile("NCNS.ini"), "[OTHER]" & vbLf & "A=1" & vbLf & "[INIT]" & vbLf & "Old=x" & vbLf & "NTP Server=ntp.example.org" & vbLf)
+        Dim f = ShowMain()
+        Assert.Equal("ntp.example.org", f.stsbarLabelServer.Text)
+        f.Close()
+
+        Dim lines = File.ReadAllLines(StartupFile("NCNS.ini"))
+        Assert.Equal({"[OTHER]", "A=1", "[INIT]"}, lines.Take(3))
+        Assert.DoesNotContain("Old=x", lines)
+        Assert.Contains("NTP Server=ntp.example.org", lines)
+    End Sub
+End Class
