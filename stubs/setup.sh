@@ -7,6 +7,9 @@ cd "$(dirname "$0")"
 gcc -shared -fPIC -o libkernel32.so kernel32.c
 gcc -shared -fPIC -o libptyshim.so ptyshim.c -ldl
 gcc -o nixieclock nixieclock.c
-if ! { [ -f /run/ncns-chronyd.pid ] && kill -0 "$(cat /run/ncns-chronyd.pid)" 2>/dev/null; }; then
+# chronyd runs as _chrony and cannot remove its pidfile at exit; a stale one would stop it starting.
+pidfile=/run/ncns-chronyd.pid
+if ! { [ -f $pidfile ] && kill -0 "$(cat $pidfile)" 2>/dev/null; }; then
+  rm -f $pidfile
   chronyd -x -f "$PWD/chrony.conf"
 fi

@@ -73,13 +73,15 @@ Public Class SyncTests
     Public Sub CommandLineSyncsThroughNtpAndExitsWithoutSaving()
         Dim psi As New ProcessStartInfo("mono", """" & ProgramPath() & """ /server:127.0.0.1 /com:" & clock.Port) With {.UseShellExecute = False, .RedirectStandardError = True}
         Dim p = Process.Start(psi)
-        Dim stderr = p.StandardError.ReadToEnd()
-        Assert.True(p.WaitForExit(30000))
+        Dim stderr = p.StandardError.ReadToEndAsync()
+        Dim exited = p.WaitForExit(30000)
+        If Not exited Then p.Kill()
+        Assert.True(exited)
         Dim now = DateTime.Now
 
         Assert.Equal(0, p.ExitCode)
         ' The kernel32 stand-in reports the local time SetLocalTime was asked to set.
-        Dim asked = DateTime.ParseExact(stderr.Split({"SetLocalTime: "}, StringSplitOptions.None)(1).Substring(0, 23), "yyyy/MM/dd HH:mm:ss.fff", CultureInfo.InvariantCulture)
+        Dim asked = DateTime.ParseExact(stderr.Result.Split({"SetLocalTime: "}, StringSplitOptions.None)(1).Substring(0, 23), "yyyy/MM/dd HH:mm:ss.fff", CultureInfo.InvariantCulture)
         Assert.InRange((now - asked).TotalSeconds, 0, 2)
         clock.NextShown()
         Dim dir = Path.GetDirectoryName(ProgramPath())
