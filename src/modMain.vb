@@ -20,6 +20,11 @@ Module modMain
             frmMain.ShowInTaskbar = False
         End If
 
+        'MonoはCenterScreenのフォームをLoadの後で中央に戻すので、Loadで設定された位置(INIのX, Y)を表示後に戻す
+        Dim locLoaded As Point
+        AddHandler frmMain.Load, Sub() locLoaded = frmMain.Location
+        AddHandler frmMain.Shown, Sub() frmMain.Location = locLoaded
+
         Try
             Application.Run(frmMain)
         Catch ex As ObjectDisposedException When frmMain.IsDisposed

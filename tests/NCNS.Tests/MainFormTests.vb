@@ -15,7 +15,7 @@ Public Class MainFormTests
         Assert.Matches("^NCNS Ver\.\d+\.\d+\.\d+$", f.Text)
         Assert.Equal(DateTime.Now.ToString("yyyy/MM/dd"), f.lblNowDate.Text)
         Dim shown = DateTime.ParseExact(f.lblNowTime.Text, "HH:mm:ss", Nothing)
-        Assert.InRange((DateTime.Now - shown).TotalSeconds, -1, 1)
+        Assert.InRange((DateTime.Now - shown).TotalSeconds, 0, 2)
         ' Without NCNS.ini: the first serial port, ntp.nict.jp, NTP on and the log shown.
         Assert.Equal(f.iSetup.pSerialport.Text, f.stsbarLabelPort.Text)
         Assert.Equal(My.Computer.Ports.SerialPortNames.FirstOrDefault(), f.iSetup.pSerialport.Text)

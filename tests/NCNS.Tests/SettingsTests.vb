@@ -14,24 +14,21 @@ Public Class SettingsTests
         f.Location = New Point(40, 30)
         Dim port = f.iSetup.pSerialport.Text
         ClickMenu(f, "ファイル(&F)", "終了(&X)")
+        Application.DoEvents()      ' takes the quit message that Application.Exit posted
 
         Assert.Equal({"[INIT]", "Port=" & port, "NTP Sync=False", "NTP Server=127.0.0.1", "LOG=False", "X=40", "Y=30"},
                      File.ReadAllLines(StartupFile("NCNS.ini")))
         Assert.Equal({"ntp.nict.jp", "127.0.0.1"}, File.ReadAllLines(StartupFile("NTPServerList.txt")))
 
-        ' Mono centres a CenterScreen form again after Load, so the position is read where Load set it.
-        Dim g As New formNCNSMain
-        Dim loaded As Point
-        AddHandler g.Load, Sub() loaded = g.Location
-        g.Show()
-        Application.DoEvents()
-        Assert.Equal(New Point(40, 30), loaded)
-        Assert.False(g.chkboxNTP_On.Checked)
-        Assert.Equal({"ntp.nict.jp", "127.0.0.1"}, g.iSetup.pNTPServerList.Items.Cast(Of String)())
-        Assert.Equal("127.0.0.1", g.stsbarLabelServer.Text)
-        Assert.Equal(port, g.stsbarLabelPort.Text)
-        Assert.False(g.rtxtLog.Visible)
-        Assert.Equal(235, g.Height)
+        RunMain({}, Sub(g)
+                        Assert.Equal(New Point(40, 30), g.Location)
+                        Assert.False(g.chkboxNTP_On.Checked)
+                        Assert.Equal({"ntp.nict.jp", "127.0.0.1"}, g.iSetup.pNTPServerList.Items.Cast(Of String)())
+                        Assert.Equal("127.0.0.1", g.stsbarLabelServer.Text)
+                        Assert.Equal(port, g.stsbarLabelPort.Text)
+                        Assert.False(g.rtxtLog.Visible)
+                        Assert.Equal(235, g.Height)
+                    End Sub)
     End Sub
 
     <Fact>

@@ -91,24 +91,12 @@ Public Class SyncTests
 
     <Fact>
     Public Sub CommandLineFailureOpensTheWindowWithTheErrorInItsLog()
-        Dim log As String() = Nothing
-        Dim visible As Boolean
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of formNCNSMain)().SingleOrDefault()
-                               If f IsNot Nothing AndAlso f.Visible Then
-                                   t.Stop()
-                                   log = LogLines(f)
-                                   visible = f.WindowState = FormWindowState.Normal AndAlso f.rtxtLog.Visible
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
         ' A bare /com: falls back to COM1, which this machine does not have.
-        modMain.Main({"/com:"})
-
-        Assert.True(visible)
-        Assert.StartsWith("エラー：", log.Last())
-        Assert.EndsWith(" ポート：COM1", log.Last())
+        RunMain({"/com:"}, Sub(f)
+                               Assert.Equal(FormWindowState.Normal, f.WindowState)
+                               Assert.True(f.rtxtLog.Visible)
+                               Assert.StartsWith("エラー：", LogLines(f).Last())
+                               Assert.EndsWith(" ポート：COM1", LogLines(f).Last())
+                           End Sub)
     End Sub
 End Class

@@ -45,6 +45,33 @@ Public MustInherit Class FormTestBase
         Return f
     End Function
 
+    ''' <summary>
+    ''' Starts the program through its Sub Main with args; once the main window is shown, inspect runs
+    ''' on it and the window is closed. A failed assertion in inspect is thrown when Main has returned.
+    ''' </summary>
+    Protected Shared Sub RunMain(args As String(), inspect As Action(Of formNCNSMain))
+        Dim failure As Exception = New Xunit.Sdk.XunitException("the main window was not shown")
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of formNCNSMain)().SingleOrDefault()
+                               If f IsNot Nothing AndAlso f.Visible Then
+                                   t.Stop()
+                                   Application.DoEvents()
+                                   Try
+                                       inspect(f)
+                                       failure = Nothing
+                                   Catch ex As Exception
+                                       failure = ex
+                                   End Try
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        modMain.Main(args)
+        t.Stop()
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
     Protected Shared Sub ClickMenu(f As formNCNSMain, menu As String, item As String)
         Dim top = f.MenuStrip1.Items.Cast(Of ToolStripMenuItem)().Single(Function(m) m.Text = menu)
         top.DropDownItems.Cast(Of ToolStripItem)().Single(Function(m) m.Text = item).PerformClick()
