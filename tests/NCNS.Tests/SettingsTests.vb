@@ -32,15 +32,14 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub SavingKeepsOtherSectionsAndReplacesInit()
-        File.WriteAllText(StartupFile("NCNS.ini"), "[OTHER]" & vbLf & "A=1" & vbLf & "[INIT]" & vbLf & "Old=x" & vbLf & "NTP Server=ntp.example.org" & vbLf)
+    Public Sub KeysMissingFromTheIniKeepTheirDefaults()
+        ' Unknown keys are ignored, and only the exact text "True" turns the log on.
+        File.WriteAllText(StartupFile("NCNS.ini"), "[INIT]" & vbLf & "Old=x" & vbLf & "NTP Server=ntp.example.org" & vbLf & "LOG=true" & vbLf)
         Dim f = ShowMain()
-        Assert.Equal("ntp.example.org", f.stsbarLabelServer.Text)
-        f.Close()
 
-        Dim lines = File.ReadAllLines(StartupFile("NCNS.ini"))
-        Assert.Equal({"[OTHER]", "A=1", "[INIT]"}, lines.Take(3))
-        Assert.DoesNotContain("Old=x", lines)
-        Assert.Contains("NTP Server=ntp.example.org", lines)
+        Assert.Equal("ntp.example.org", f.stsbarLabelServer.Text)
+        Assert.Equal({"ntp.example.org"}, f.iSetup.pNTPServerList.Items.Cast(Of String)())
+        Assert.True(f.chkboxNTP_On.Checked)
+        Assert.False(f.rtxtLog.Visible)
     End Sub
 End Class
