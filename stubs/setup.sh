@@ -7,9 +7,9 @@ cd "$(dirname "$0")"
 gcc -shared -fPIC -o libkernel32.so kernel32.c
 gcc -shared -fPIC -o libptyshim.so ptyshim.c -ldl
 gcc -o nixieclock nixieclock.c
-# chronyd runs as _chrony and cannot remove its pidfile at exit; a stale one would stop it starting.
-pidfile=/run/ncns-chronyd.pid
-if ! { [ -f $pidfile ] && kill -0 "$(cat $pidfile)" 2>/dev/null; }; then
-  rm -f $pidfile
+# Unless something serves 127.0.0.1:123 already. chronyd runs as _chrony and cannot remove its
+# pidfile at exit, and a stale one would stop it starting.
+if ! ss -Hlun 'sport = :123' | grep -q 127.0.0.1; then
+  rm -f /run/ncns-chronyd.pid
   chronyd -x -f "$PWD/chrony.conf"
 fi
