@@ -39,21 +39,23 @@ Public Class MainFormTests
     <Fact>
     Public Sub OptionsOkAddsNewServerAndUpdatesStatusBar()
         Dim f = ShowMain()
-        WhenShown(f.iSetup, Sub()
-                                Assert.Equal(New Point(f.Left + 60, f.Top + 60), f.iSetup.Location)
-                                f.iSetup.pNTPServerList.Text = "ntp.example.org"
-                                f.iSetup.btnOK.PerformClick()
-                            End Sub)
+        Dim shownAt As Point
+        WhenShown(Function() f.iSetup, Sub(dlg)
+                                           shownAt = dlg.Location
+                                           f.iSetup.pNTPServerList.Text = "ntp.example.org"
+                                           f.iSetup.btnOK.PerformClick()
+                                       End Sub)
         ClickMenu(f, "設定(&S)", "オプション(&O)")
 
+        Assert.Equal(New Point(f.Left + 60, f.Top + 60), shownAt)
         Assert.Equal({"ntp.nict.jp", "ntp.example.org"}, f.iSetup.pNTPServerList.Items.Cast(Of String)())
         Assert.Equal("ntp.example.org", f.stsbarLabelServer.Text)
 
         ' The same name again, in other case, is not added twice.
-        WhenShown(f.iSetup, Sub()
-                                f.iSetup.pNTPServerList.Text = "NTP.EXAMPLE.ORG"
-                                f.iSetup.btnOK.PerformClick()
-                            End Sub)
+        WhenShown(Function() f.iSetup, Sub(dlg)
+                                           f.iSetup.pNTPServerList.Text = "NTP.EXAMPLE.ORG"
+                                           f.iSetup.btnOK.PerformClick()
+                                       End Sub)
         ClickMenu(f, "設定(&S)", "オプション(&O)")
         Assert.Equal(2, f.iSetup.pNTPServerList.Items.Count)
     End Sub
@@ -61,10 +63,10 @@ Public Class MainFormTests
     <Fact>
     Public Sub OptionsCancelChangesNothing()
         Dim f = ShowMain()
-        WhenShown(f.iSetup, Sub()
-                                f.iSetup.pNTPServerList.Text = "ntp.example.org"
-                                f.iSetup.btnCalcel.PerformClick()
-                            End Sub)
+        WhenShown(Function() f.iSetup, Sub(dlg)
+                                           f.iSetup.pNTPServerList.Text = "ntp.example.org"
+                                           f.iSetup.btnCalcel.PerformClick()
+                                       End Sub)
         ClickMenu(f, "設定(&S)", "オプション(&O)")
 
         Assert.False(f.iSetup.pChanged)
@@ -76,13 +78,15 @@ Public Class MainFormTests
     Public Sub VersionInfoShowsProductAndVersionBesideTheMainWindow()
         Dim f = ShowMain()
         Dim seen As String = Nothing
-        WhenShown(f.iInfo, Sub()
-                               Assert.Equal(New Point(f.Left + 60, f.Top + 60), f.iInfo.Location)
-                               seen = f.iInfo.lblProductName.Text & " " & f.iInfo.lblVersion.Text
-                               f.iInfo.btnOK.PerformClick()
-                           End Sub)
+        Dim shownAt As Point
+        WhenShown(Function() f.iInfo, Sub(dlg)
+                                          shownAt = dlg.Location
+                                          seen = f.iInfo.lblProductName.Text & " " & f.iInfo.lblVersion.Text
+                                          f.iInfo.btnOK.PerformClick()
+                                      End Sub)
         ClickMenu(f, "ヘルプ(&H)", "バージョン情報")
 
+        Assert.Equal(New Point(f.Left + 60, f.Top + 60), shownAt)
         Assert.Equal(f.Text, seen)
         Assert.False(f.iInfo.Visible)
     End Sub

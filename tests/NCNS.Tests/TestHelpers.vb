@@ -51,22 +51,17 @@ Public MustInherit Class FormTestBase
     ''' </summary>
     Protected Shared Sub RunMain(args As String(), inspect As Action(Of formNCNSMain))
         Dim failure As Exception = New Xunit.Sdk.XunitException("the main window was not shown")
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of formNCNSMain)().SingleOrDefault()
-                               If f IsNot Nothing AndAlso f.Visible Then
-                                   t.Stop()
-                                   Application.DoEvents()
-                                   Try
-                                       inspect(f)
-                                       failure = Nothing
-                                   Catch ex As Exception
-                                       failure = ex
-                                   End Try
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
+        Dim t = WhenShown(Function() Application.OpenForms.OfType(Of formNCNSMain)().SingleOrDefault(),
+                          Sub(f)
+                              Application.DoEvents()
+                              Try
+                                  inspect(DirectCast(f, formNCNSMain))
+                                  failure = Nothing
+                              Catch ex As Exception
+                                  failure = ex
+                              End Try
+                              f.Close()
+                          End Sub)
         modMain.Main(args)
         t.Stop()
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
@@ -77,17 +72,22 @@ Public MustInherit Class FormTestBase
         top.DropDownItems.Cast(Of ToolStripItem)().Single(Function(m) m.Text = item).PerformClick()
     End Sub
 
-    ''' <summary>Runs action on the UI thread once dlg is visible, e.g. inside a ShowDialog.</summary>
-    Protected Shared Sub WhenShown(dlg As Form, action As Action)
+    ''' <summary>
+    ''' Runs action on the UI thread once the form that find returns is visible, e.g. inside ShowDialog or
+    ''' Application.Run. The action must not throw: the message loop would take the exception.
+    ''' </summary>
+    Protected Shared Function WhenShown(find As Func(Of Form), action As Action(Of Form)) As Timer
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               If dlg.Visible Then
+                               Dim f = find()
+                               If f IsNot Nothing AndAlso f.Visible Then
                                    t.Stop()
-                                   action()
+                                   action(f)
                                End If
                            End Sub
         t.Start()
-    End Sub
+        Return t
+    End Function
 
     Protected Shared Function LogLines(f As formNCNSMain) As String()
         Return f.rtxtLog.Lines.Where(Function(l) l <> "").ToArray()
