@@ -2,8 +2,9 @@ Module modMain
 
     ''' <summary>
     ''' プログラムの開始位置。コマンドライン引数があればlstboxCmdLineに格納してchkboxCmdLineをオンにし、
-    ''' フォームを最小化、タスクバー非表示で起動する（コンソールアプリケーションからの実行対応）。
+    ''' フォームを最小化で起動する（コンソールアプリケーションからの実行対応）。
     ''' エラー時はformNCNSMain_Shownが通常状態に戻す。
+    ''' ShowInTaskbarは変えない：MonoはLoad後のShowInTaskbar変更でハンドルを作り直し、Loadをもう一度実行する。
     ''' </summary>
     <STAThread()> _
     Public Sub Main(ByVal cmdArgs() As String)
@@ -17,7 +18,6 @@ Module modMain
             frmMain.lstboxCmdLine.Items.AddRange(cmdArgs)
             frmMain.chkboxCmdLine.Checked = True
             frmMain.WindowState = FormWindowState.Minimized
-            frmMain.ShowInTaskbar = False
         End If
 
         'MonoはCenterScreenのフォームをLoadの後で中央に戻すので、Loadで設定された位置(INIのX, Y)を表示後に戻す

@@ -97,6 +97,10 @@ Public Class SyncTests
                                Assert.True(f.rtxtLog.Visible)
                                Assert.StartsWith("エラー：", LogLines(f).Last())
                                Assert.EndsWith(" ポート：COM1", LogLines(f).Last())
+                               ' Load runs once: one attempt, and the server list is not read twice.
+                               Assert.Single(LogLines(f), Function(l) l.StartsWith("エラー："))
+                               Dim servers = f.iSetup.pNTPServerList.Items.Cast(Of String)()
+                               Assert.Equal(servers.Distinct().Count(), servers.Count())
                            End Sub)
     End Sub
 End Class
