@@ -267,7 +267,7 @@ Public Class formNCNSMain
         mtxtboxDate.ImeMode = ImeMode.Off               'IMEモードをオフにする
         mtxtboxDate.ImeMode = ImeMode.Disable           '半角英数モードにする
         mtxtboxDate.Mask = "00/00/00"                   '入力可能な文字を指定
-        mtxtboxDate.Text = Date.Now.ToString("yy:MM:dd")
+        mtxtboxDate.Text = Date.Now.ToString("yy/MM/dd")
         mtxtboxDate.InsertKeyMode = InsertKeyMode.Overwrite     '上書きモードに設定
 
         mtxtboxTime.ImeMode = ImeMode.Off               'IMEモードをオフにする
@@ -733,7 +733,7 @@ Public Class formNCNSMain
 
 #Region "NTP同期クリック"
     Private Function NTPSync(ByVal argServer As String) As Boolean
-        Dim Soc As UdpClient
+        Dim Soc As UdpClient = Nothing
         Dim EP As IPEndPoint
         Dim HostEntry As Net.IPHostEntry
 
@@ -746,9 +746,10 @@ Public Class formNCNSMain
             HostEntry = Dns.GetHostEntry(argServer)    '名前解決を行う  
             'Net.IPEndPointクラスのインスタンスの生成(ＩＰアドレスとポート番号をセット)
             'ポート番号にはNTPの標準ポート番号である123を使用
-            'HostEntry.AddressList(0)にてIPAddressオブジェクトを取得
-            EP = New Net.IPEndPoint(HostEntry.AddressList(0), 123)
-            Debug.WriteLine("  -HostName:" & argServer & "  IPAdress:" & HostEntry.AddressList(0).ToString())
+            ' The UdpClient is IPv4, so the first IPv4 address in HostEntry.AddressList is taken; a
+            ' name without one keeps its first address.
+            EP = New Net.IPEndPoint(If(Array.Find(HostEntry.AddressList, Function(a) a.AddressFamily = AddressFamily.InterNetwork), HostEntry.AddressList(0)), 123)
+            Debug.WriteLine("  -HostName:" & argServer & "  IPAdress:" & EP.Address.ToString())
             'タイムアウト設定
             Soc.Client.ReceiveTimeout = 8000        '8秒でタイムアウト設定
             ' Connect fixes the server as the default remote end for Send and Receive. The request
@@ -776,13 +777,19 @@ Public Class formNCNSMain
                 rtxtLog.addtxt("エラー：サーバーが応答しません", RTEnum.msgERR)
             Else
                 'パソコンの時刻を合わせる処理
-                SetTime()
-                rtxtLog.addtxt("PCの時刻を同期しました", RTEnum.msgMSG)
+                If SetTime() Then
+                    rtxtLog.addtxt("PCの時刻を同期しました", RTEnum.msgMSG)
+                Else
+                    ' SetLocalTime fails without the right to change the time.
+                    errflg = True
+                    rtxtLog.addtxt("エラー：" & New ComponentModel.Win32Exception().Message, RTEnum.msgERR)
+                End If
             End If
             'UDPクライアントを閉じる
             Soc.Close()
         Catch ex As System.Net.Sockets.SocketException
             ' Name-resolution failures and receive timeouts both arrive here as SocketException.
+            If Soc IsNot Nothing Then Soc.Close()
             errflg = True
             rtxtLog.addtxt("エラー：" & ex.Message & " ホスト名：" & argServer, RTEnum.msgERR)
         End Try
@@ -884,9 +891,10 @@ Public Class formNCNSMain
 #Region "パソコン時刻の設定"
     ''' <summary>
     ''' Sets the PC clock from the server's transmit timestamp at offset 40. The timestamp is
-    ''' converted to local time because SetLocalTime takes local time.
+    ''' converted to local time because SetLocalTime takes local time. Returns False when
+    ''' SetLocalTime fails.
     ''' </summary>
-    Private Sub SetTime()
+    Private Function SetTime() As Boolean
         '取り出した時刻の設定
         Dim dt As Date = RetCalDateTZone(GetDecimalSec(40))
 
@@ -903,8 +911,8 @@ Public Class formNCNSMain
             .second = CType(dt.Second, Short)
             .milliseconds = CType(dt.Millisecond, Short)
         End With
-        SetLocalTime(st)
-    End Sub
+        Return SetLocalTime(st) <> 0
+    End Function
 #End Region
 
 #Region "NTPのレスポンスから時刻を取り出す"

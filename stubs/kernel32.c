@@ -3,6 +3,7 @@
  * Mono finds it as libkernel32.so through LD_LIBRARY_PATH.
  * - GetPrivateProfileSectionW / WritePrivateProfileSectionW read and write a real INI file.
  * - SetLocalTime leaves this machine's clock alone and writes the time it was asked for on stderr.
+ *   As Windows refuses it without the right to change the time, it refuses anyone but root.
  * Mono hands the section name and path over as UTF-8 C strings (the path with Windows '\'), and
  * the section block to write as UTF-16, because that parameter is marked LPWStr.
  * Build: gcc -shared -fPIC -o stubs/libkernel32.so stubs/kernel32.c
@@ -12,6 +13,8 @@
 #include <string.h>
 #include <strings.h>
 #include <stdint.h>
+#include <errno.h>
+#include <unistd.h>
 
 typedef struct {
     int16_t year, month, dayOfWeek, day, hour, minute, second, milliseconds;
@@ -142,6 +145,10 @@ int WritePrivateProfileSectionW(const char *section, const uint16_t *block, cons
 
 int SetLocalTime(const SYSTEMTIME *st)
 {
+    if (geteuid() != 0) {
+        errno = 1314; /* ERROR_PRIVILEGE_NOT_HELD; Mono hands errno to Marshal.GetLastWin32Error */
+        return 0;
+    }
     fprintf(stderr, "SetLocalTime: %04d/%02d/%02d %02d:%02d:%02d.%03d\n", st->year, st->month, st->day,
             st->hour, st->minute, st->second, st->milliseconds);
     fflush(stderr);

@@ -38,23 +38,41 @@ Public Class SyncTests
     <Fact>
     Public Sub PcSyncWithNtpSetsThePcClockFirstThenSends()
         Dim f = ShowMainOnClock()
-        f.iSetup.pNTPServerList.Text = "127.0.0.1"
-        Dim before = DateTime.UtcNow
-        f.btnAutoSync.PerformClick()
-        Dim after = DateTime.UtcNow
+        ' stubs/setup.sh lists ntp.ncns.test in /etc/hosts as ::1 before 127.0.0.1, where chrony answers.
+        For Each server In {"127.0.0.1", "ntp.ncns.test"}
+            f.rtxtLog.Clear()
+            f.iSetup.pNTPServerList.Text = server
+            Dim before = DateTime.UtcNow
+            f.btnAutoSync.PerformClick()
+            Dim after = DateTime.UtcNow
 
-        Assert.Equal({"PCの時刻を同期中", "PCの時刻を同期しました", "ニキシー管時計を同期中"}, LogLines(f).Take(3))
-        Assert.InRange(clock.NextShown(), before, after)
+            Assert.Equal({"PCの時刻を同期中", "PCの時刻を同期しました", "ニキシー管時計を同期中"}, LogLines(f).Take(3))
+            Assert.InRange(clock.NextShown(), before, after)
+        Next
     End Sub
 
+    Private Declare Function seteuid Lib "libc" (ByVal euid As Integer) As Integer
+
     <Fact>
-    Public Sub PcSyncWithUnknownServerLogsErrorAndSendsNothing()
+    Public Sub PcSyncWithNtpFailureLogsErrorAndSendsNothing()
         Dim f = ShowMainOnClock()
         f.iSetup.pNTPServerList.Text = "no-such-host.invalid"
         f.btnAutoSync.PerformClick()
 
         Assert.EndsWith(" ホスト名：no-such-host.invalid", LogLines(f).Last())
         Assert.StartsWith("エラー：", LogLines(f).Last())
+        Assert.Null(clock.NextLine(1500))
+
+        ' Without the right to set the PC clock, which the kernel32 stand-in gives to root alone.
+        f.rtxtLog.Clear()
+        f.iSetup.pNTPServerList.Text = "127.0.0.1"
+        Assert.Equal(0, seteuid(65534))
+        Try
+            f.btnAutoSync.PerformClick()
+        Finally
+            seteuid(0)
+        End Try
+        Assert.Equal({"PCの時刻を同期中", "エラー：" & New ComponentModel.Win32Exception(1314).Message}, LogLines(f))
         Assert.Null(clock.NextLine(1500))
     End Sub
 
