@@ -747,7 +747,8 @@ Public Class formNCNSMain
             'Net.IPEndPointクラスのインスタンスの生成(ＩＰアドレスとポート番号をセット)
             'ポート番号にはNTPの標準ポート番号である123を使用
             ' The UdpClient is IPv4, so the first IPv4 address in HostEntry.AddressList is taken; a
-            ' name without one keeps its first address.
+            ' name without one keeps its first address, and under Mono Connect then fails with the
+            ' SocketException caught below.
             EP = New Net.IPEndPoint(If(Array.Find(HostEntry.AddressList, Function(a) a.AddressFamily = AddressFamily.InterNetwork), HostEntry.AddressList(0)), 123)
             Debug.WriteLine("  -HostName:" & argServer & "  IPAdress:" & EP.Address.ToString())
             'タイムアウト設定
