@@ -103,7 +103,7 @@ Public Class formNCNSMain
     ''' successful command-line run exits without showing the form. On error the form opens with the
     ''' log shown so the message can be read.
     ''' </summary>
-    Private Sub formNCNSMain_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub formNCNSMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         'ヘルプファイル名を設定する
         helpProvider1.HelpNamespace = "NCNS.chm"
@@ -485,7 +485,7 @@ Public Class formNCNSMain
 #End Region
 
 #Region "フォームクローズ時処理"
-    Private Sub formNCTCMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub formNCNSMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' This is skipped while the command-line flag is set. In that case initProcForm never ran,
         ' so the setup dialog's empty port and server lists would otherwise overwrite the saved
         ' settings.

@@ -3,7 +3,7 @@ Module modMain
     ''' <summary>
     ''' プログラムの開始位置。コマンドライン引数があればlstboxCmdLineに格納してchkboxCmdLineをオンにし、
     ''' フォームを最小化で起動する（コンソールアプリケーションからの実行対応）。
-    ''' エラー時はformNCNSMain_Shownが通常状態に戻す。
+    ''' エラー時はformNCNSMain_Loadが通常状態に戻す。
     ''' ShowInTaskbarは変えない：MonoはLoad後のShowInTaskbar変更でハンドルを作り直し、Loadをもう一度実行する。
     ''' </summary>
     <STAThread()> _
