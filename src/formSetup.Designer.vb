@@ -26,7 +26,7 @@ Partial Class formSetup
         Me.txtboxSerialport = New System.Windows.Forms.TextBox()
         Me.txtboxNTPServerList = New System.Windows.Forms.TextBox()
         Me.btnOK = New System.Windows.Forms.Button()
-        Me.btnCalcel = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'cmbboxNTPServerList
@@ -80,14 +80,14 @@ Partial Class formSetup
         Me.btnOK.Text = "OK"
         Me.btnOK.UseVisualStyleBackColor = True
         '
-        'btnCalcel
+        'btnCancel
         '
-        Me.btnCalcel.Location = New System.Drawing.Point(392, 85)
-        Me.btnCalcel.Name = "btnCalcel"
-        Me.btnCalcel.Size = New System.Drawing.Size(81, 28)
-        Me.btnCalcel.TabIndex = 9
-        Me.btnCalcel.Text = "キャンセル"
-        Me.btnCalcel.UseVisualStyleBackColor = True
+        Me.btnCancel.Location = New System.Drawing.Point(392, 85)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(81, 28)
+        Me.btnCancel.TabIndex = 9
+        Me.btnCancel.Text = "キャンセル"
+        Me.btnCancel.UseVisualStyleBackColor = True
         '
         'formSetup
         '
@@ -95,7 +95,7 @@ Partial Class formSetup
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(488, 138)
-        Me.Controls.Add(Me.btnCalcel)
+        Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.txtboxNTPServerList)
         Me.Controls.Add(Me.txtboxSerialport)
@@ -115,5 +115,5 @@ Partial Class formSetup
     Friend WithEvents txtboxSerialport As System.Windows.Forms.TextBox
     Friend WithEvents txtboxNTPServerList As System.Windows.Forms.TextBox
     Friend WithEvents btnOK As System.Windows.Forms.Button
-    Friend WithEvents btnCalcel As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
 End Class

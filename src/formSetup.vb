@@ -61,7 +61,7 @@ Public Class formSetup
         Me.Close()
     End Sub
 
-    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCalcel.Click
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         flgChanged = False
         Me.Close()
     End Sub

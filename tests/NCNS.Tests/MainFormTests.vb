@@ -65,7 +65,7 @@ Public Class MainFormTests
         Dim f = ShowMain()
         WhenShown(Function() f.iSetup, Sub(dlg)
                                            f.iSetup.pNTPServerList.Text = "ntp.example.org"
-                                           f.iSetup.btnCalcel.PerformClick()
+                                           f.iSetup.btnCancel.PerformClick()
                                        End Sub)
         ClickMenu(f, "設定(&S)", "オプション(&O)")
 
