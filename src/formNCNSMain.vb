@@ -349,7 +349,7 @@ Public Class formNCNSMain
         stsbarLabelProcessing.BorderStyle = Border3DStyle.SunkenOuter               '境界線の種類を指定する
 
 
-        Dim ports As String() = My.Computer.Ports.SerialPortNames.ToList().ToArray()   'シリアルポートの数を取得
+        Dim ports As String() = My.Computer.Ports.SerialPortNames.ToArray()   'シリアルポートの数を取得
         Dim curItem As String           'ファイルテキスト行見取り用
         Dim curCnt As Long              'ファイルテキスト行見取り用
         Dim keyValue As String          'ファイルテキスト行見取り用
@@ -859,7 +859,7 @@ Public Class formNCNSMain
         Dim BaseDate As Date
         Dim IntervalMsec As TimeSpan
 
-        IntervalMsec = TimeSpan.FromMilliseconds(CType(msec, Double))
+        IntervalMsec = TimeSpan.FromMilliseconds(msec)
 
         BaseDate = #1/1/1900#
         BaseDate = BaseDate.Add(IntervalMsec)
@@ -878,7 +878,7 @@ Public Class formNCNSMain
         Dim IntervalMsec As TimeSpan
 
         'ミリ秒単位の経過時間を時刻に
-        IntervalMsec = TimeSpan.FromMilliseconds(CType(msec, Double))
+        IntervalMsec = TimeSpan.FromMilliseconds(msec)
 
         BaseDate = #1/1/1900#
         BaseDate = BaseDate.Add(IntervalMsec)
@@ -929,13 +929,13 @@ Public Class formNCNSMain
         '上位4バイト取得
         '　上位4バイト　：　秒数（32 bits integer）
         For i = 0 To 3
-            tDecimalHigh4Byte = CType((256 * tDecimalHigh4Byte) + CDec(Bdata(offset + i)), Decimal)
+            tDecimalHigh4Byte = (256 * tDecimalHigh4Byte) + Bdata(offset + i)
         Next
 
         '下位4バイト取得
         '　下位4バイト　：　小数秒（0x100000000 分の 1 単位)
         For i = 4 To 7
-            tDecimalLow4Byte = CType((256 * tDecimalLow4Byte) + CDec(Bdata(offset + i)), Decimal)
+            tDecimalLow4Byte = (256 * tDecimalLow4Byte) + Bdata(offset + i)
         Next
 
         Return Decimal.Floor((tDecimalHigh4Byte * 1000) + ((tDecimalLow4Byte * 1000) / CDec(2 ^ 32)))
@@ -1006,15 +1006,8 @@ Public Class formNCNSMain
 
 #Region "フォームタイマー処理"
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim formLocateX, formLocateY As Integer             'フォームの座標格納用
-
         lblNowDate.Text = DateTime.Now.ToString("yyyy/MM/dd")
         lblNowTime.Text = DateTime.Now.ToString("HH:mm:ss")
-
-        'ドラッグフォームのロケーションを取得
-        formLocateX = Me.Left
-        formLocateY = Me.Top
-
     End Sub
 #End Region
 
