@@ -500,9 +500,9 @@ Public Class formNCNSMain
             iniSection = "INIT"
 
             '内容を取得
-            iniBufVal = "Port=" & iSetup.cmbboxSerialport.Text & vbNullChar & _
+            iniBufVal = "Port=" & iSetup.pSerialport.Text & vbNullChar & _
                          "NTP Sync=" & chkboxNTP_On.Checked & vbNullChar & _
-                         "NTP Server=" & iSetup.cmbboxNTPServerList.Text & vbNullChar & _
+                         "NTP Server=" & iSetup.pNTPServerList.Text & vbNullChar & _
                          "LOG=" & menuSetupLog.Checked & vbNullChar & _
                          "X=" & Me.Location.X & vbNullChar & _
                          "Y=" & Me.Location.Y & vbNullChar & vbNullChar
